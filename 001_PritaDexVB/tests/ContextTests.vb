@@ -4,8 +4,7 @@ Imports Xunit
 Public Class ContextTests
     <Fact>
     Public Sub OpensByConfiguredNameAndByConnectionString()
-        Dim fleet As New Fleet()
-        Using named As New PritaDexEntities(),
+        Using fleet As New Fleet(), named As New PritaDexEntities(),
               direct As New PritaDexEntities(ConnectionString, PritaDexEntities.GetBackendConfiguration(), XmlMetadataSource.FromAssemblyResource("PritaDex.rlinq"))
             Assert.Equal("Compact " & fleet.Tag, named.Categories.Single(Function(c) c.CategoryID = fleet.CategoryID).CategoryName)
             Assert.Equal("Compact " & fleet.Tag, direct.Categories.Single(Function(c) c.CategoryID = fleet.CategoryID).CategoryName)
@@ -14,8 +13,7 @@ Public Class ContextTests
 
     <Fact>
     Public Sub QueriesTheSixSetsWithTheirListsAndReferences()
-        Dim fleet As New Fleet()
-        Using db As New PritaDexEntities()
+        Using fleet As New Fleet(), db As New PritaDexEntities()
             Dim category = db.Categories.Single(Function(c) c.CategoryID = fleet.CategoryID)
             Assert.Equal({"I" & fleet.Tag, "R" & fleet.Tag}, category.Cars.Select(Function(c) c.TagNumber).OrderBy(Function(t) t))
             Assert.Equal(34.95D, category.RentalRates.Single().Rate.Value)

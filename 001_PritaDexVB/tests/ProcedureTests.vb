@@ -3,8 +3,7 @@ Imports Xunit
 Public Class ProcedureTests
     <Fact>
     Public Sub CarsWithLastUsedForOneCategoryGivesTheLatestCustomerOrNothing()
-        Dim fleet As New Fleet()
-        Using db As New PritaDexEntities()
+        Using fleet As New Fleet(), db As New PritaDexEntities()
             Dim cars = db.UspCarsWithLastUsedSel(Of CarsWithLastUsed)(fleet.CategoryID)
             Assert.Equal({fleet.RentedCarID, fleet.IdleCarID}, cars.Select(Function(c) c.CarID))
             Assert.Equal("Last " & fleet.Tag, cars(0).LastCustomerFullName)
@@ -15,8 +14,7 @@ Public Class ProcedureTests
 
     <Fact>
     Public Sub CarsWithLastUsedForNothingGivesEveryCategoryAsObjectRows()
-        Dim fleet As New Fleet()
-        Using db As New PritaDexEntities()
+        Using fleet As New Fleet(), db As New PritaDexEntities()
             Dim rows = db.UspCarsWithLastUsedSel(Nothing).Cast(Of Object()).ToList()
             Dim rented = rows.Single(Function(r) CInt(r(0)) = fleet.RentedCarID)
             Assert.Equal({fleet.RentedCarID, "R" & fleet.Tag, "Toyota", "Corolla", "Compact " & fleet.Tag, "Last " & fleet.Tag}, rented)
@@ -26,8 +24,7 @@ Public Class ProcedureTests
 
     <Fact>
     Public Sub CarsSelListsEveryCar()
-        Dim fleet As New Fleet()
-        Using db As New PritaDexEntities()
+        Using fleet As New Fleet(), db As New PritaDexEntities()
             Assert.Equal("V" & fleet.Tag, db.UspCarsSel(Of Car)().Single(Function(c) c.CarID = fleet.OtherCarID).TagNumber)
             Assert.Equal({fleet.OtherCarID, "V" & fleet.Tag, "Ford", "Transit", fleet.OtherCategoryID},
                          db.UspCarsSel().Cast(Of Object()).Single(Function(r) CInt(r(0)) = fleet.OtherCarID))
@@ -36,8 +33,7 @@ Public Class ProcedureTests
 
     <Fact>
     Public Sub CarSelGivesTheCarOfAKnownIDAndNoRowForAnUnknownOne()
-        Dim fleet As New Fleet()
-        Using db As New PritaDexEntities()
+        Using fleet As New Fleet(), db As New PritaDexEntities()
             Dim car = db.UspCarSel(Of Car)(fleet.IdleCarID).Single()
             Assert.Equal("I" & fleet.Tag, car.TagNumber)
             Assert.Equal(fleet.CategoryID, car.CategoryID)
