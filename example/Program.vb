@@ -1,9 +1,13 @@
 Imports PritaDexVB
+Imports Telerik.OpenAccess.RT
+Imports Telerik.OpenAccess.RT.OID
+Imports Telerik.OpenAccess.SPI
 
 ''' <summary>
 ''' Prints the categories with their cars and rates, the cars with their last customer (for the
 ''' category ID given as first argument, else all), all cars and the car whose ID is the second
-''' argument.
+''' argument; then has the runtime's stand-in make a PritaDex.Category persistent, load it again by
+''' its identity, change its name and save it.
 ''' </summary>
 Module Program
     Sub Main(args As String())
@@ -28,5 +32,18 @@ Module Program
                 Next
             End If
         End Using
+
+        Dim store As New Dictionary(Of IObjectId, Object())()
+        Dim creator As New InMemoryPersistenceManager(store)
+        creator.MakePersistent(New PritaDex.Category With {.CategoryID = 9, .CategoryName = "Luxury", .ImageFileName = "luxury.png"})
+        creator.SaveChanges()
+        Dim manager As New InMemoryPersistenceManager(store)
+        Dim id As New IntIdentity(GetType(PritaDex.Category), 9)
+        Dim luxury = DirectCast(manager.GetObjectById(id), PritaDex.Category)
+        Console.WriteLine($"Category {luxury.CategoryID} loaded by identity: {luxury.CategoryName}, {luxury.ImageFileName}")
+        luxury.CategoryName = "Premium"
+        Console.WriteLine($"Renamed: persistent {luxury.OpenAccessEnhancedIsPersistent()}, new {luxury.OpenAccessEnhancedIsNew()}, CategoryName dirty {luxury.OpenAccessEnhancedIsDirty("CategoryName")}")
+        manager.SaveChanges()
+        Console.WriteLine($"Saved: the store holds {String.Join(", ", store(id).Skip(1).Take(3))}; CategoryName dirty {luxury.OpenAccessEnhancedIsDirty("CategoryName")}")
     End Sub
 End Module

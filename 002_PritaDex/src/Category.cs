@@ -8,6 +8,7 @@ namespace PritaDex
     using Telerik.OpenAccess.SPI.dataobjects;
     using Telerik.OpenAccess.RT;
     using System.Reflection;
+    using PritaDexVB;
 
     /// <summary>
     /// This base class has no state and no persistent fields.
@@ -432,7 +433,7 @@ namespace PritaDex
 			// Registers every entity type of the rental model in one call, so the first use of
 			// Category also makes RentalOrder, Customer, Employee, Car and RentalRate known to the
 			// persistence runtime.
-			PersistentClassesRegistry.RegisterAssembly(new Type[]{typeof(PritaDex.Category),typeof(PritaDex.RentalOrder),typeof(PritaDex.Customer),typeof(PritaDex.Employee),typeof(PritaDex.Car),typeof(PritaDex.RentalRate)});
+			PersistentClassesRegistry.RegisterAssembly(new Type[]{typeof(PritaDex.Category),typeof(PritaDexVB.RentalOrder),typeof(PritaDexVB.Customer),typeof(PritaDexVB.Employee),typeof(PritaDexVB.Car),typeof(PritaDexVB.RentalRate)});
         }
         [EditorBrowsable(EditorBrowsableState.Never)]
         static public int OpenAccessEnhancedGetManagedFieldCount()
