@@ -28,11 +28,9 @@ namespace Telerik.OpenAccess
         public SqlParameter(string name, OpenAccessType type)
         {
             Name = name;
-            Type = type;
         }
 
         public string Name { get; }
-        public OpenAccessType Type { get; }
     }
 
     public class OpenAccessContext : IDisposable

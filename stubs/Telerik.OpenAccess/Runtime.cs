@@ -78,17 +78,15 @@ namespace Telerik.OpenAccess.RT
         {
             public RegistryFieldInfo(FieldInfo field, bool isPrimaryKey, bool isDefaultFetchGroup, bool isVersion, string propertyName)
             {
-                Field = field;
                 IsPrimaryKey = isPrimaryKey;
                 PropertyName = propertyName;
             }
 
-            public FieldInfo Field { get; }
             public bool IsPrimaryKey { get; }
             public string PropertyName { get; }
         }
 
-        public record Registration(Type IdType, RegistryFieldInfo[] FieldInfos, Type SuperClassType, CreateInstance CreateInstance);
+        public record Registration(Type IdType, RegistryFieldInfo[] FieldInfos, CreateInstance CreateInstance);
 
         public static IReadOnlyDictionary<Type, Registration> Types => types;
         public static IReadOnlyCollection<Type> KnownTypes => knownTypes;
@@ -96,7 +94,7 @@ namespace Telerik.OpenAccess.RT
         public static void RegisterType(Type type, Type idType, RegistryFieldInfo[] fieldInfos, Type superClassType, CreateInstance createInstance)
         {
             lock (types)
-                types[type] = new Registration(idType, fieldInfos, superClassType, createInstance);
+                types[type] = new Registration(idType, fieldInfos, createInstance);
         }
 
         public static void RegisterAssembly(Type[] types)
