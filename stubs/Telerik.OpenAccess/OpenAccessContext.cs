@@ -115,20 +115,7 @@ namespace Telerik.OpenAccess
         /// </summary>
         public IEnumerable<T> Translate<T>(OADataReader reader)
         {
-            using (reader)
-            {
-                while (reader.Reader.Read())
-                {
-                    object item = Activator.CreateInstance(typeof(T));
-                    for (int i = 0; i < reader.Reader.FieldCount; i++)
-                    {
-                        PropertyInfo property = typeof(T).GetProperty(reader.Reader.GetName(i), BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase);
-                        if (property != null && property.CanWrite && !reader.Reader.IsDBNull(i))
-                            property.SetValue(item, Convert.ChangeType(reader.Reader.GetValue(i), Nullable.GetUnderlyingType(property.PropertyType) ?? property.PropertyType));
-                    }
-                    yield return (T)item;
-                }
-            }
+            return Read(typeof(T), reader).Cast<T>();
         }
 
         public void Dispose()
@@ -140,8 +127,25 @@ namespace Telerik.OpenAccess
         {
             OACommand command = Connection.CreateCommand();
             command.CommandText = "SELECT * FROM " + metadata.Classes[type.Name].Table;
-            MethodInfo translate = typeof(OpenAccessContext).GetMethod(nameof(Translate)).MakeGenericMethod(type);
-            return ((IEnumerable)translate.Invoke(this, new object[] { command.ExecuteReader() })).Cast<object>().ToList();
+            return Read(type, command.ExecuteReader()).ToList();
+        }
+
+        private static IEnumerable<object> Read(Type type, OADataReader reader)
+        {
+            using (reader)
+            {
+                while (reader.Reader.Read())
+                {
+                    object item = Activator.CreateInstance(type);
+                    for (int i = 0; i < reader.Reader.FieldCount; i++)
+                    {
+                        PropertyInfo property = type.GetProperty(reader.Reader.GetName(i), BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase);
+                        if (property != null && property.CanWrite && !reader.Reader.IsDBNull(i))
+                            property.SetValue(item, Convert.ChangeType(reader.Reader.GetValue(i), Nullable.GetUnderlyingType(property.PropertyType) ?? property.PropertyType));
+                    }
+                    yield return item;
+                }
+            }
         }
 
         private static object Value(object item, string name)
