@@ -110,10 +110,14 @@ Public Class PritaDexEntities
         paramCategoryID.Value = categoryID
         paramCategoryID.Direction = System.Data.ParameterDirection.Input
         command.Parameters.Add(paramCategoryID)
-        reader = command.ExecuteReader()
-        ' ToList reads every row before returning, with Translate filling one T per row from the
-        ' result columns.
-        Return Me.Translate(Of T)(reader).ToList()
+        Using command
+            reader = command.ExecuteReader()
+            Using reader
+                ' ToList reads every row before returning, with Translate filling one T per row from the
+                ' result columns.
+                Return Me.Translate(Of T)(reader).ToList()
+            End Using
+        End Using
     End Function
 
     Public Function UspCarsSel() As Object()
@@ -130,8 +134,12 @@ Public Class PritaDexEntities
         command = Me.Connection.CreateCommand()
         command.CommandType = System.Data.CommandType.StoredProcedure
         command.CommandText = "usp_Cars_sel"
-        reader = command.ExecuteReader()
-        Return Me.Translate(Of T)(reader).ToList()
+        Using command
+            reader = command.ExecuteReader()
+            Using reader
+                Return Me.Translate(Of T)(reader).ToList()
+            End Using
+        End Using
     End Function
 
     Public Function UspCarSel(carID As Nullable(Of Int32)) As Object()
@@ -153,8 +161,12 @@ Public Class PritaDexEntities
         paramCarID.Value = carID
         paramCarID.Direction = System.Data.ParameterDirection.Input
         command.Parameters.Add(paramCarID)
-        reader = command.ExecuteReader()
-        Return Me.Translate(Of T)(reader).ToList()
+        Using command
+            reader = command.ExecuteReader()
+            Using reader
+                Return Me.Translate(Of T)(reader).ToList()
+            End Using
+        End Using
     End Function
 
 

@@ -9,6 +9,7 @@ Public Class ProcedureTests
             Assert.Equal("Last " & fleet.Tag, cars(0).LastCustomerFullName)
             Assert.Null(cars(1).LastCustomerFullName)
             Assert.Equal("Compact " & fleet.Tag, cars(1).CategoryName)
+            Assert.Contains(db.Cars, Function(c) c.CarID = fleet.IdleCarID)
         End Using
     End Sub
 

@@ -27,7 +27,7 @@ namespace Telerik.OpenAccess.Data.Common
         }
     }
 
-    public class OACommand
+    public class OACommand : IDisposable
     {
         private readonly MySqlCommand command;
 
@@ -44,6 +44,11 @@ namespace Telerik.OpenAccess.Data.Common
         public OADataReader ExecuteReader()
         {
             return new OADataReader(command.ExecuteReader());
+        }
+
+        public void Dispose()
+        {
+            command.Dispose();
         }
     }
 

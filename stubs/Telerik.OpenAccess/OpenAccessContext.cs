@@ -88,30 +88,31 @@ namespace Telerik.OpenAccess
         public T[] ExecuteStoredProcedure<T>(string spSqlStatement, IList<SqlParameter> parameters, object[] parameterValues)
         {
             string[] parts = spSqlStatement.Split('\'');
-            OACommand command = Connection.CreateCommand();
-            command.CommandType = CommandType.StoredProcedure;
-            command.CommandText = parts[1];
-            for (int i = 0; i < parts[2].Count(c => c == '?'); i++)
-                command.Parameters.Add(new OAParameter { ParameterName = parameters[i].Name, Value = parameterValues[i] });
-            OADataReader reader = command.ExecuteReader();
-            if (typeof(T) != typeof(object))
-                return Translate<T>(reader).ToArray();
-            var result = new List<T>();
-            using (reader)
+            using (OACommand command = Connection.CreateCommand())
             {
-                while (reader.Reader.Read())
+                command.CommandType = CommandType.StoredProcedure;
+                command.CommandText = parts[1];
+                for (int i = 0; i < parts[2].Count(c => c == '?'); i++)
+                    command.Parameters.Add(new OAParameter { ParameterName = parameters[i].Name, Value = parameterValues[i] });
+                using (OADataReader reader = command.ExecuteReader())
                 {
-                    var values = new object[reader.Reader.FieldCount];
-                    reader.Reader.GetValues(values);
-                    result.Add((T)(object)values.Select(value => value is DBNull ? null : value).ToArray());
+                    if (typeof(T) != typeof(object))
+                        return Translate<T>(reader).ToArray();
+                    var result = new List<T>();
+                    while (reader.Reader.Read())
+                    {
+                        var values = new object[reader.Reader.FieldCount];
+                        reader.Reader.GetValues(values);
+                        result.Add((T)(object)values.Select(value => value is DBNull ? null : value).ToArray());
+                    }
+                    return result.ToArray();
                 }
             }
-            return result.ToArray();
         }
 
         /// <summary>
-        /// One T per row, each property set from the column of its name; the reader closes after
-        /// the last row.
+        /// One T per row, each property set from the column of its name; the reader stays open for
+        /// its caller to close.
         /// </summary>
         public IEnumerable<T> Translate<T>(OADataReader reader)
         {
@@ -125,26 +126,26 @@ namespace Telerik.OpenAccess
 
         private List<object> Select(Type type)
         {
-            OACommand command = Connection.CreateCommand();
-            command.CommandText = "SELECT * FROM " + metadata.Classes[type.Name].Table;
-            return Read(type, command.ExecuteReader()).ToList();
+            using (OACommand command = Connection.CreateCommand())
+            {
+                command.CommandText = "SELECT * FROM " + metadata.Classes[type.Name].Table;
+                using (OADataReader reader = command.ExecuteReader())
+                    return Read(type, reader).ToList();
+            }
         }
 
         private static IEnumerable<object> Read(Type type, OADataReader reader)
         {
-            using (reader)
+            while (reader.Reader.Read())
             {
-                while (reader.Reader.Read())
+                object item = Activator.CreateInstance(type);
+                for (int i = 0; i < reader.Reader.FieldCount; i++)
                 {
-                    object item = Activator.CreateInstance(type);
-                    for (int i = 0; i < reader.Reader.FieldCount; i++)
-                    {
-                        PropertyInfo property = type.GetProperty(reader.Reader.GetName(i), BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase);
-                        if (property != null && property.CanWrite && !reader.Reader.IsDBNull(i))
-                            property.SetValue(item, Convert.ChangeType(reader.Reader.GetValue(i), Nullable.GetUnderlyingType(property.PropertyType) ?? property.PropertyType));
-                    }
-                    yield return item;
+                    PropertyInfo property = type.GetProperty(reader.Reader.GetName(i), BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase);
+                    if (property != null && property.CanWrite && !reader.Reader.IsDBNull(i))
+                        property.SetValue(item, Convert.ChangeType(reader.Reader.GetValue(i), Nullable.GetUnderlyingType(property.PropertyType) ?? property.PropertyType));
                 }
+                yield return item;
             }
         }
 
