@@ -13,4 +13,4 @@ CREATE DATABASE IF NOT EXISTS PritaDex;
 CREATE USER IF NOT EXISTS 'pritadex'@'localhost' IDENTIFIED BY 'pritadex';
 GRANT ALL ON PritaDex.* TO 'pritadex'@'localhost';
 SQL
-mariadb PritaDex < 001_PritaDexVB/src/PritaDex.sql
+mariadb PritaDex < PritaDexVB/src/PritaDex.sql
