@@ -118,35 +118,35 @@ namespace PritaDex
         {
             // Every state query returns false while no state manager is attached, so a new,
             // unattached Category reads as not persistent, not new and not dirty.
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return false;
             return OpenAccessEnhancedStateManager.isPersistent(this);
         }
         [EditorBrowsable(EditorBrowsableState.Never)]
         public bool OpenAccessEnhancedIsTransactional()
         {
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return false;
             return OpenAccessEnhancedStateManager.isTransactional(this);
         }
         [EditorBrowsable(EditorBrowsableState.Never)]
         public bool OpenAccessEnhancedIsNew()
         {
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return false;
             return OpenAccessEnhancedStateManager.isNew(this);
         }
         [EditorBrowsable(EditorBrowsableState.Never)]
         public bool OpenAccessEnhancedIsDirty(string fieldName)
         {
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return false;
             return OpenAccessEnhancedStateManager.isDirty(this, fieldName);
         }
         [EditorBrowsable(EditorBrowsableState.Never)]
         public bool OpenAccessEnhancedIsDeleted()
         {
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return false;
             return OpenAccessEnhancedStateManager.isDeleted(this);
         }
@@ -154,7 +154,7 @@ namespace PritaDex
         public void OpenAccessEnhancedMakeDirty(string fieldName)
         {
             // Marking a field dirty is silently ignored when no state manager is attached.
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return;
             OpenAccessEnhancedStateManager.makeDirty(this, fieldName);
         }
@@ -162,7 +162,7 @@ namespace PritaDex
         public IPersistenceManager OpenAccessEnhancedGetPersistenceManager()
         {
             // Returns null rather than throwing when the object is not attached.
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return null;
             return OpenAccessEnhancedStateManager.GetPersistenceManager(this);
         }
@@ -170,7 +170,7 @@ namespace PritaDex
         public IObjectId OpenAccessEnhancedGetObjectId()
         {
             // Returns null when no state manager is attached, even if categoryID is set.
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return null;
             return OpenAccessEnhancedStateManager.getObjectId(this);
         }
@@ -180,7 +180,7 @@ namespace PritaDex
             StateManager sm = instance.OpenAccessEnhancedStateManager;
             // The collection accessors do not look at the flags, so any attached state manager can
             // load the list on first access.
-            if ((object)sm != null)
+            if (sm != null)
             {
                 int slot = 0 + OpenAccessEnhancedInheritedFieldCount;
                 if (!sm.isLoaded(instance, slot))
@@ -192,7 +192,7 @@ namespace PritaDex
         static public void OpenAccessEnhancedSetcars(Category instance, IList<Car> value)
         {
             StateManager sm = instance.OpenAccessEnhancedStateManager;
-            if ((object)sm != null)
+            if (sm != null)
             {
                 sm.setObjectField(instance, 0 + OpenAccessEnhancedInheritedFieldCount, instance.cars, value);
                 return;
@@ -208,7 +208,7 @@ namespace PritaDex
         static public void OpenAccessEnhancedSetcategoryID(Category instance, int value)
         {
             StateManager sm = instance.OpenAccessEnhancedStateManager;
-            if ((object)sm != null)
+            if (sm != null)
             {
                 sm.setIntField(instance, 1 + OpenAccessEnhancedInheritedFieldCount, instance.categoryID, value);
                 return;
@@ -224,11 +224,11 @@ namespace PritaDex
             if (instance.OpenAccessEnhancedFlags > 0)
             {
                 StateManager sm = instance.OpenAccessEnhancedStateManager;
-                if ((object)sm != null)
+                if (sm != null)
                 {
                     int slot = 2 + OpenAccessEnhancedInheritedFieldCount;
                     if (!sm.isLoaded(instance, slot))
-                        return (string)sm.getStringField(instance, slot, instance.categoryName);
+                        return sm.getStringField(instance, slot, instance.categoryName);
                 }
             }
             return instance.categoryName;
@@ -241,7 +241,7 @@ namespace PritaDex
             if (instance.OpenAccessEnhancedFlags != 0)
             {
                 StateManager sm = instance.OpenAccessEnhancedStateManager;
-                if ((object)sm != null)
+                if (sm != null)
                 {
                     // Passing the old and new value lets the state manager record the change. The
                     // field itself is not assigned here.
@@ -257,11 +257,11 @@ namespace PritaDex
             if (instance.OpenAccessEnhancedFlags > 0)
             {
                 StateManager sm = instance.OpenAccessEnhancedStateManager;
-                if ((object)sm != null)
+                if (sm != null)
                 {
                     int slot = 3 + OpenAccessEnhancedInheritedFieldCount;
                     if (!sm.isLoaded(instance, slot))
-                        return (string)sm.getStringField(instance, slot, instance.imageFileName);
+                        return sm.getStringField(instance, slot, instance.imageFileName);
                 }
             }
             return instance.imageFileName;
@@ -272,7 +272,7 @@ namespace PritaDex
             if (instance.OpenAccessEnhancedFlags != 0)
             {
                 StateManager sm = instance.OpenAccessEnhancedStateManager;
-                if ((object)sm != null)
+                if (sm != null)
                 {
                     sm.setStringField(instance, 3 + OpenAccessEnhancedInheritedFieldCount, instance.imageFileName, value);
                     return;
@@ -284,7 +284,7 @@ namespace PritaDex
         static public IList<RentalRate> OpenAccessEnhancedGetrentalRates(Category instance)
         {
             StateManager sm = instance.OpenAccessEnhancedStateManager;
-            if ((object)sm != null)
+            if (sm != null)
             {
                 int slot = 4 + OpenAccessEnhancedInheritedFieldCount;
                 if (!sm.isLoaded(instance, slot))
@@ -296,7 +296,7 @@ namespace PritaDex
         static public void OpenAccessEnhancedSetrentalRates(Category instance, IList<RentalRate> value)
         {
             StateManager sm = instance.OpenAccessEnhancedStateManager;
-            if ((object)sm != null)
+            if (sm != null)
             {
                 sm.setObjectField(instance, 4 + OpenAccessEnhancedInheritedFieldCount, instance.rentalRates, value);
                 return;
@@ -308,7 +308,7 @@ namespace PritaDex
         {
             // An existing state manager decides what replaces it, because it may refuse or adjust
             // the handover. Only a null manager is overwritten directly.
-            if ((object)OpenAccessEnhancedStateManager != null)
+            if (OpenAccessEnhancedStateManager != null)
                 OpenAccessEnhancedStateManager = OpenAccessEnhancedStateManager.replacingStateManager(this, newSM);
             else
                 OpenAccessEnhancedStateManager = newSM;
@@ -370,14 +370,14 @@ namespace PritaDex
         public virtual void OpenAccessEnhancedPreSerialize()
         {
             // Does nothing for an unattached object.
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return;
             OpenAccessEnhancedStateManager.preSerialize(this);
         }
         [EditorBrowsable(EditorBrowsableState.Never)]
         public virtual void OpenAccessEnhancedReplaceFlags()
         {
-            if ((object)OpenAccessEnhancedStateManager == null)
+            if (OpenAccessEnhancedStateManager == null)
                 return;
             OpenAccessEnhancedFlags = OpenAccessEnhancedStateManager.replacingFlags(this);
         }
