@@ -412,15 +412,14 @@ namespace PritaDex
         [EditorBrowsable(EditorBrowsableState.Never)]
         static Category ()
         {
-            // Must equal the length of fieldInfos and the 5 in
-            // OpenAccessEnhancedGetManagedFieldCount.
+            // The length of fieldInfos and the count in OpenAccessEnhancedGetManagedFieldCount.
             OpenAccessEnhancedSlotCount = 5;
             // The array index of each entry is the field's slot number, and it must match the
             // switch cases in OpenAccessEnhancedReplaceField and OpenAccessEnhancedProvideField
             // and the constants in the accessors: cars 0, categoryID 1, categoryName 2,
             // imageFileName 3, rentalRates 4. Reordering one side without the others swaps field
             // values.
-            PersistentClassesRegistry.RegistryFieldInfo[] fieldInfos = new PersistentClassesRegistry.RegistryFieldInfo[5];
+            PersistentClassesRegistry.RegistryFieldInfo[] fieldInfos = new PersistentClassesRegistry.RegistryFieldInfo[OpenAccessEnhancedSlotCount];
             fieldInfos[0] = new PersistentClassesRegistry.RegistryFieldInfo(typeof(Category).GetField("cars", BindingFlags.Instance| BindingFlags.NonPublic), false, false, false, "Cars");
             fieldInfos[1] = new PersistentClassesRegistry.RegistryFieldInfo(typeof(Category).GetField("categoryID", BindingFlags.Instance| BindingFlags.NonPublic), true, false, false, "CategoryID");
             fieldInfos[2] = new PersistentClassesRegistry.RegistryFieldInfo(typeof(Category).GetField("categoryName", BindingFlags.Instance| BindingFlags.NonPublic), false, true, false, "CategoryName");
@@ -439,7 +438,7 @@ namespace PritaDex
         static public int OpenAccessEnhancedGetManagedFieldCount()
         {
             // This is 5 + 0 here, because nothing is inherited.
-            return 5 + OpenAccessEnhancedInheritedFieldCount;
+            return OpenAccessEnhancedSlotCount + OpenAccessEnhancedInheritedFieldCount;
         }
         [EditorBrowsable(EditorBrowsableState.Never)]
         public virtual void OpenAccessEnhancedCopyKeyFieldsToObjectId(IObjectId oid)
