@@ -84,12 +84,10 @@ Public Class PritaDexEntities
     End Property
 
     Public Function UspCarsWithLastUsedSel(categoryID As Nullable(Of Int32)) As Object()
-        Dim retVal As Object()
         Dim parameters As List(Of SqlParameter) = New List(Of SqlParameter)(New SqlParameter() {New SqlParameter("CategoryID", OpenAccessType.Int32)})
         ' Each "?" takes the next value from the object array, paired in order with the parameter
         ' list. A categoryID with no value boxes to Nothing.
-        retVal = Me.ExecuteStoredProcedure(Of Object)("'usp_Cars_with_LastUsed_sel' ?", parameters, New Object() {categoryID})
-        Return retVal
+        Return Me.ExecuteStoredProcedure(Of Object)("'usp_Cars_with_LastUsed_sel' ?", parameters, New Object() {categoryID})
     End Function
 
     ''' <summary>
@@ -121,11 +119,9 @@ Public Class PritaDexEntities
     End Function
 
     Public Function UspCarsSel() As Object()
-        Dim retVal As Object()
         ' The procedure takes no arguments, so the call has no "?", no parameter list and an empty
         ' value array.
-        retVal = Me.ExecuteStoredProcedure(Of Object)("'usp_Cars_sel' ", Nothing, New Object() {})
-        Return retVal
+        Return Me.ExecuteStoredProcedure(Of Object)("'usp_Cars_sel' ", Nothing, New Object() {})
     End Function
 
     Public Function UspCarsSel(Of T)() As List(Of T)
@@ -143,10 +139,8 @@ Public Class PritaDexEntities
     End Function
 
     Public Function UspCarSel(carID As Nullable(Of Int32)) As Object()
-        Dim retVal As Object()
         Dim parameters As List(Of SqlParameter) = New List(Of SqlParameter)(New SqlParameter() {New SqlParameter("CarID", OpenAccessType.Int32)})
-        retVal = Me.ExecuteStoredProcedure(Of Object)("'usp_Car_sel' ?", parameters, New Object() {carID})
-        Return retVal
+        Return Me.ExecuteStoredProcedure(Of Object)("'usp_Car_sel' ?", parameters, New Object() {carID})
     End Function
 
     Public Function UspCarSel(Of T)(carID As Nullable(Of Int32)) As List(Of T)
