@@ -8,7 +8,7 @@ Public Class Customer
     Private _country As String
     Private _city As String
     Private _state As String
-    Private _zIPCode As String
+    Private _zipCode As String
     Private _rentalOrders As IList(Of RentalOrder)
 
     Public Sub New()
@@ -87,10 +87,10 @@ Public Class Customer
 
     Public Overridable Property ZIPCode As String
         Get
-            Return _zIPCode
+            Return _zipCode
         End Get
         Set(ByVal value As String)
-            _zIPCode = value
+            _zipCode = value
         End Set
     End Property
 
